@@ -58,7 +58,7 @@ Public Class Game1
 			LogicGame.Am(i) = New AmmoC()
 			LogicGame.Am(i).vN = 0
 			LogicGame.Bah(i) = New BahC()
-			LogicGame.Bah(i).vD = 0
+			LogicGame.Bah(i).EffectPause = 0
 		Next
 
 		LogicGame.LoadGame()

@@ -280,10 +280,10 @@ Module LogicGame
     End Sub
 
     Public Sub BahNew(X As Single, Y As Single)
-        ' This takes the first slot with vD = 0. When all nine slots are busy, nothing is spawned
+        ' This takes the first slot with EffectPause = 0. When all nine slots are busy, nothing is spawned
         ' and no sound plays.
         For i = 0 To 8
-            If Bah(i).vD = 0 Then
+            If Bah(i).EffectPause = 0 Then
                 Bah(i).Formiruem(X, Y)
                 ResursGame.BahS.Play()
                 Exit For
@@ -317,7 +317,7 @@ Module LogicGame
         ' array means splitting this loop.
         For i = 0 To 8                ' обновляем все снаряды
             Am(i).vN = 0
-            Bah(i).vD = 0
+            Bah(i).EffectPause = 0
         Next
 
         Tank.StParametrs(11, 7, 3, 78, 1)             ' Cтавим танк
@@ -403,14 +403,14 @@ Module LogicGame
     Public Sub OpenURL()
         ' A failure to launch the browser is swallowed so the game keeps running.
         Try
-            System.Diagnostics.Process.Start("http://games.example")
+            System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo("http://games.example") With {.UseShellExecute = True})
         Catch ex As Exception
             'Ошибка открытия сайта
         End Try
     End Sub
     Public Sub OpenURLFull()
         Try
-            System.Diagnostics.Process.Start("http://games.example/break-in")
+            System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo("http://games.example/break-in") With {.UseShellExecute = True})
         Catch ex As Exception
             'Ошибка открытия сайта
         End Try

@@ -10,7 +10,7 @@ Module ResursGame
     ''' The settings file sits in the current user's application data folder, so each Windows user
     ''' gets a separate file.
     ''' </summary>
-    Public FilR As New IniFile(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\hgb.ini")
+    Public FilR As New IniFile(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData, Environment.SpecialFolderOption.Create), "hgb.ini"))
     '''<summary>
     '''Вкудючение полноэкранного режима
     '''</summary>
