@@ -280,8 +280,8 @@ Module LogicGame
     End Sub
 
     Public Sub BahNew(X As Single, Y As Single)
-        ' This takes the first slot with EffectPause = 0. When all nine slots are busy, nothing is spawned
-        ' and no sound plays.
+        ' This takes the first slot with EffectPause = 0. When all nine slots are busy, nothing is
+        ' spawned and no sound plays.
         For i = 0 To 8
             If Bah(i).EffectPause = 0 Then
                 Bah(i).Formiruem(X, Y)

@@ -7,6 +7,7 @@ Public Class GameFixture
     Implements IDisposable
     Public ReadOnly IniPath As String = IO.Path.Combine(IO.Path.GetTempPath(), "hgb-test-" & Guid.NewGuid().ToString("N") & ".ini")
     Public Game As Game1
+    Public StartScene As Integer
     Private Failure As Exception
     Private ReadOnly Runner As Threading.Thread
 
@@ -25,6 +26,7 @@ Public Class GameFixture
                                       End Sub)
         Runner.Start()
         WaitFor(Function() LogicGame.fps > 0)
+        StartScene = LogicGame.Scene
         Threading.Thread.Sleep(500)
     End Sub
 
@@ -100,7 +102,7 @@ Public Class GameTests
     Public Sub StartShowsTitleWithContentLoaded()
         Assert.Equal(New Point(800, 480), F.Game.Window.ClientBounds.Size)
         Assert.Equal("Combat a lot", F.Game.Window.Title)
-        Assert.Equal(3, LogicGame.Scene)
+        Assert.Equal(3, F.StartScene)
         Assert.Equal(190, ResursGame.DlT.Width)
         Assert.True(ResursGame.MotorT.IsLooped)
         Assert.NotNull(ResursGame.sFs)
