@@ -40,7 +40,7 @@ Public Class AmmoC
     '''</summary>
     Private Sub Update()
         ' Collisions are checked before and after the move, so both the cell the shell leaves and
-        ' the cell it enters are tested.
+        ' the cell it enters are tested. A shell stopped by the first check is not tested again.
         Mesto()
         Select Case vN
             ' The slot is freed once the shell passes -5 on the left or top, 805 across or 485
@@ -50,7 +50,7 @@ Public Class AmmoC
             Case 3 : M.Y += v * LogicGame.fps : If M.Y > 485 Then vN = 0
             Case 4 : M.X -= v * LogicGame.fps : If M.X < -5 Then vN = 0
         End Select
-        Mesto()
+        If vN > 0 Then Mesto()
     End Sub
     '''<summary>
     '''Процедура проверки положения снаряда

@@ -213,7 +213,7 @@ Public Class Game1
 						If LogicGame.t1.X > 533 And LogicGame.t1.X < 684 AndAlso LogicGame.t1.Y > 233 And LogicGame.t1.Y < 383 Then
 
 							' Sleduushij uroven
-							If LevelsGame.LT < 25 Then
+							If LevelsGame.LT < 24 Then
 								LevelsGame.LT += 1
 
 								LevelsGame.Levels()

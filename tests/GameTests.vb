@@ -189,6 +189,18 @@ Public Class GameTests
     End Sub
 
     <Fact>
+    Public Sub NextLevelAfterTheLastLevelGoesToLevelSelect()
+        LevelsGame.L(0, 0) = 23
+        OpenLevel(24)
+        PoleGame.P(4, 6, 3) = 9999          ' a finish one cell ahead of the tank
+        Play()
+        F.WaitFor(Function() LogicGame.Scene = 18)
+        F.Click(600, 300)
+        F.WaitFor(Function() LogicGame.Scene = 5)
+        Assert.Equal(24, LevelsGame.LT)
+    End Sub
+
+    <Fact>
     Public Sub TankOutOfFuelLoses()
         LevelsGame.L(0, 0) = 1
         OpenLevel(2)
@@ -232,6 +244,22 @@ Public Class GameTests
         F.WaitFor(Function() Not PoleGame.Vrag)
         Assert.Equal(213, PoleGame.P(5, 0, 5))
         Assert.Equal(2, LogicGame.Tank.Ammo)
+    End Sub
+
+    <Fact>
+    Public Sub ShellMetInTheTanksCellCostsItsDamageOnce()
+        OpenLevel(1)
+        Play()
+        ' An enemy shell the tank has just driven into: the check before the shell's move hits.
+        Dim shell As AmmoC = LogicGame.Am(0)
+        shell.M = LogicGame.Tank.M
+        shell.nX = 0
+        shell.nY = 0
+        shell.vT = 1
+        shell.vN = 1
+        F.WaitFor(Function() shell.vN = 0)
+        Threading.Thread.Sleep(200)
+        Assert.Equal(2, LogicGame.Tank.Armor)
     End Sub
 
     <Fact>
