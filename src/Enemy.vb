@@ -45,7 +45,7 @@ Module Enemy
     End Sub
     Private Sub Vistrel(ByVal x As Integer, ByVal y As Integer, ByVal n As Integer, ByVal m As Integer)
         ' There are nine slots; when all are busy, nothing is fired and no sound plays.
-        For i As Integer = 0 To 8
+        For i As Integer = 0 To AmmoS
             If Am(i).vN = 0 Then
                 Am(i).vN = n
                 Am(i).vT = m

@@ -19,7 +19,7 @@ Module LogicGame
     Public StartGame As Boolean = False          ' начали новую игру
     Public StopGame As Boolean = True          ' стоп игры - процессор отключен
     Public Tank As New TankC            'танк
-    Public Am(8) As AmmoC                     ' снаряды
+    Public Am(AmmoS) As AmmoC                     ' снаряды
     Public Bah(8) As BahC           ' бах массив
     Private FullGamesN As Single = 180
     Private FullGames As Boolean = False

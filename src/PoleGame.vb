@@ -47,7 +47,7 @@ Module PoleGame
         Next
 
         LogicGame.Tank.Draw()
-        For i = 0 To 8
+        For i = 0 To LogicGame.AmmoS
             LogicGame.Am(i).Draw()
         Next
         For i = 0 To 8

@@ -532,7 +532,7 @@ Public Class TankC
         If Ammo > 0 Then
             ' Slots 0 to 8 are shared and the first with vN = 0 is taken. If all are in flight, no
             ' ammo is spent and no sound plays.
-            For R As Integer = 0 To 8
+            For R As Integer = 0 To LogicGame.AmmoS
                 If LogicGame.Am(R).vN = 0 Then
                     LogicGame.Am(R).vN = Dn
                     ' vT = 0 marks the shell as the player's, so AmmoC never applies it to the
