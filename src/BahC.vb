@@ -30,7 +30,7 @@ Public Class BahC
                     Posision.Y = bah(aa, 1)
                     ' Keeps the Byte conversion in range; a particle that crossed zero this frame
                     ' is skipped.
-                    If bah(aa, 2) > 0 And bah(aa, 2) < 255 Then LogicGame.spriteBatch.Draw(ResursGame.AllT, Posision, New Rectangle(&H100, &H5D, 8, 8), Color.FromNonPremultiplied(255, 255, 255, CType(bah(aa, 2), Byte)))
+                    If bah(aa, 2) > 0 And bah(aa, 2) < 255 Then LogicGame.spriteBatch.Draw(ResursGame.AllT, Posision, New Rectangle(256, 93, 8, 8), Color.FromNonPremultiplied(255, 255, 255, CType(bah(aa, 2), Byte)))
 
                 Else
                     bah(aa, 0) += bah(aa, 3) * LogicGame.fps
@@ -39,7 +39,7 @@ Public Class BahC
 
                     Posision.X = bah(aa, 0)
                     Posision.Y = bah(aa, 1)
-                    If bah(aa, 2) > 0 And bah(aa, 2) < 255 Then LogicGame.spriteBatch.Draw(ResursGame.AllT, Posision, New Rectangle(&HE9, &H5D, &HD, &HD), Color.FromNonPremultiplied(255, 255, 255, CType(bah(aa, 2), Byte)))
+                    If bah(aa, 2) > 0 And bah(aa, 2) < 255 Then LogicGame.spriteBatch.Draw(ResursGame.AllT, Posision, New Rectangle(233, 93, 13, 13), Color.FromNonPremultiplied(255, 255, 255, CType(bah(aa, 2), Byte)))
                 End If
                 Flag = False
             End If
@@ -68,7 +68,7 @@ Public Class BahC
 
                 Posision.X = bah(aa, 0)
                 Posision.Y = bah(aa, 1)
-                If bah(aa, 2) > 0 And bah(aa, 2) < 255 Then LogicGame.spriteBatch.Draw(ResursGame.AllT, Posision, New Rectangle(&H100, &H5D, 8, 8), Color.FromNonPremultiplied(255, 255, 255, CType(bah(aa, 2), Byte)))
+                If bah(aa, 2) > 0 And bah(aa, 2) < 255 Then LogicGame.spriteBatch.Draw(ResursGame.AllT, Posision, New Rectangle(256, 93, 8, 8), Color.FromNonPremultiplied(255, 255, 255, CType(bah(aa, 2), Byte)))
 
             Else
                 bah(aa, 0) = x + LogicGame.Rnd.Next(0, 27)
@@ -83,7 +83,7 @@ Public Class BahC
 
                 Posision.X = bah(aa, 0)
                 Posision.Y = bah(aa, 1)
-                If bah(aa, 2) > 0 And bah(aa, 2) < 255 Then LogicGame.spriteBatch.Draw(ResursGame.AllT, Posision, New Rectangle(&HE9, &H5D, &HD, &HD), Color.FromNonPremultiplied(255, 255, 255, CType(bah(aa, 2), Byte)))
+                If bah(aa, 2) > 0 And bah(aa, 2) < 255 Then LogicGame.spriteBatch.Draw(ResursGame.AllT, Posision, New Rectangle(233, 93, 13, 13), Color.FromNonPremultiplied(255, 255, 255, CType(bah(aa, 2), Byte)))
             End If
         Next
         EffectPause = 1
