@@ -70,8 +70,8 @@ Public Class Game1
 
 	Protected Overrides Sub Update(ByVal gameTime As GameTime)
 		LogicGame.fps = CSng(gameTime.ElapsedGameTime.TotalMilliseconds)
-		LogicGame.t1.X = CSng(Mouse.GetState().X)
-		LogicGame.t1.Y = CSng(Mouse.GetState().Y)
+		LogicGame.t1.X = Mouse.GetState().X
+		LogicGame.t1.Y = Mouse.GetState().Y
 
 		If Mouse.GetState().LeftButton = ButtonState.Pressed Then
 			Select Case LogicGame.Scene

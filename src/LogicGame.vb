@@ -87,8 +87,8 @@ Module LogicGame
                 ' 18 + 3 * 118 = 372.
                 For semya = 0 To 3
                     For rozvod = 0 To 5
-                        pos.X = 9 + rozvod * (125 + (9))
-                        pos.Y = 18 + semya * (112 + (6))
+                        pos.X = 9 + rozvod * (125 + 9)
+                        pos.Y = 18 + semya * (112 + 6)
                         nomerLevel = nomerLevel + 1
 
                         Dim mState As MouseState = Mouse.GetState()
@@ -194,7 +194,7 @@ Module LogicGame
 
                 spriteBatch.Draw(ResursGame.AllT, New Vector2(729, 408), New Rectangle(227, 0, 76, 66), Color.White)       ' pay
 
-                Tuman(1)               ' за всеми объектами
+                Tuman(True)               ' за всеми объектами
 
                 spriteBatch.Draw(ResursGame.WinT, New Vector2(120, 120), New Rectangle(0, 0, 540, 240), Color.White)       ' die
                 spriteBatch.Draw(ResursGame.AllT, New Vector2(145, 136), New Rectangle(210, 339, 259, 72), Color.White)               ' win1
@@ -214,7 +214,7 @@ Module LogicGame
 
                 spriteBatch.Draw(ResursGame.AllT, New Vector2(729, 408), New Rectangle(227, 0, 76, 66), Color.White)       ' pay
 
-                Tuman(1)               ' за всеми объектами
+                Tuman(True)               ' за всеми объектами
 
                 spriteBatch.Draw(ResursGame.WinT, New Vector2(120, 120), New Rectangle(0, 0, 540, 240), Color.White)       ' die
                 spriteBatch.Draw(ResursGame.AllT, New Vector2(145, 136), New Rectangle(208, 418, 259, 81), Color.White)      ' pay
@@ -240,7 +240,7 @@ Module LogicGame
 
                 spriteBatch.Draw(ResursGame.AllT, New Vector2(729, 408), New Rectangle(227, 0, 76, 66), Color.White)       ' pay
 
-                Tuman(1)               ' за всеми объектами
+                Tuman(True)               ' за всеми объектами
 
                 spriteBatch.Draw(ResursGame.WinT, New Vector2(120, 120), New Rectangle(0, 0, 540, 240), Color.White)       ' die
                 spriteBatch.Draw(ResursGame.AllT, New Vector2(135, 127), New Rectangle(208, 511, 311, 100), Color.White)      ' new win
@@ -327,14 +327,12 @@ Module LogicGame
     End Sub
     ''' <summary>
     ''' This draws 14 by 8 tiles of 60 pixels, 840 by 480 in all, which covers the 800 wide screen.
-    ''' It draws only when PoleGame.Xd is 100. Alpha is 99 for False and 190 for True, and callers
-    ''' passing 1 get True.
+    ''' It draws only when PoleGame.Xd is 100. Alpha is 99 for False and 190 for True.
     ''' </summary>
     Public Sub Tuman(panel As Boolean)
         Dim I As Integer = 0            ' глобальные переменные
         Dim J As Integer = 0
         Dim pkt As New Vector2
-        Dim i1 As Integer = 13
         Dim aT As Byte = 0
         If Not panel Then
             aT = 99
@@ -342,7 +340,7 @@ Module LogicGame
             aT = 190
         End If
         For J = 0 To 7                  '  все столбики
-            For I = 0 To i1               ' все ряды
+            For I = 0 To 13               ' все ряды
                 pkt.X = I * 60      ' координаты
                 pkt.Y = J * 60
                 If PoleGame.Xd = 100 Then

@@ -497,7 +497,6 @@ Public Class TankC
     '''Процедура проверки прохождения
     '''</summary>
     Private Function Prohod(ByVal x As Integer, ByVal y As Integer) As Boolean
-        Dim proh As Boolean = True
         ' The field spans columns 0 to 11 and rows 0 to 7. Anything outside is blocked.
         If x < 0 Or x > 11 Or y < 0 Or y > 7 Then Return False
         ' Layer 1 above 999 blocks, unless layer 2 is nonzero on the same cell.
@@ -507,7 +506,7 @@ Public Class TankC
         If PoleGame.P(x, y, 3) > 19 And PoleGame.P(x, y, 3) < 9999 Then Return False
         ' Layer 5 above 100 also blocks.
         If PoleGame.P(x, y, 5) > 100 Then Return False
-        Return proh
+        Return True
     End Function
     '''<summary>
     '''Процедура проверки положения танка в ячейке
