@@ -85,10 +85,10 @@ Module LogicGame
                 ' The grid is 4 rows of 6 cells, giving levels 1 to 24. Each cell is 125 by 112
                 ' with gaps of 9 and 6, so the last cell starts at X = 9 + 5 * 134 = 679 and Y =
                 ' 18 + 3 * 118 = 372.
-                For semya = 0 To 3
-                    For rozvod = 0 To 5
-                        pos.X = 9 + rozvod * (125 + 9)
-                        pos.Y = 18 + semya * (112 + 6)
+                For row = 0 To 3
+                    For column = 0 To 5
+                        pos.X = 9 + column * (125 + 9)
+                        pos.Y = 18 + row * (112 + 6)
                         nomerLevel = nomerLevel + 1
 
                         Dim mState As MouseState = Mouse.GetState()

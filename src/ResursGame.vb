@@ -12,7 +12,7 @@ Module ResursGame
     ''' </summary>
     Public FilR As New IniFile(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData, Environment.SpecialFolderOption.Create), "hgb.ini"))
     '''<summary>
-    '''Вкудючение полноэкранного режима
+    '''Ссылка на полную версию уже открыта, значок больше не показываем
     '''</summary>
     Public Mag As Boolean = False
     '''<summary>
