@@ -63,8 +63,8 @@ Public Class BahC
                 bah(aa, 4) = (LogicGame.Rnd.Next(0, 27) * 0.0036F)
                 bah(aa, 5) = 0
 
-                If (LogicGame.Rnd.Next(0, 2)) < 1 Then bah(aa, 3) *= -1
-                If (LogicGame.Rnd.Next(0, 2)) < 1 Then bah(aa, 4) *= -1
+                If LogicGame.Rnd.Next(0, 2) < 1 Then bah(aa, 3) *= -1
+                If LogicGame.Rnd.Next(0, 2) < 1 Then bah(aa, 4) *= -1
 
                 Posision.X = bah(aa, 0)
                 Posision.Y = bah(aa, 1)
@@ -78,8 +78,8 @@ Public Class BahC
                 bah(aa, 4) = (LogicGame.Rnd.Next(0, 12) * 0.001F)
                 bah(aa, 5) = 1
 
-                If (LogicGame.Rnd.Next(0, 2)) < 1 Then bah(aa, 3) *= -1
-                If (LogicGame.Rnd.Next(0, 2)) < 1 Then bah(aa, 4) *= -1
+                If LogicGame.Rnd.Next(0, 2) < 1 Then bah(aa, 3) *= -1
+                If LogicGame.Rnd.Next(0, 2) < 1 Then bah(aa, 4) *= -1
 
                 Posision.X = bah(aa, 0)
                 Posision.Y = bah(aa, 1)

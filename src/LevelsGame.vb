@@ -33,7 +33,7 @@ Module LevelsGame
                     k = 8
                     While k < 12
                         ' Row 6 is skipped, so columns 8..11 get 1 in every row except row 6.
-                        If Not (i = 6) Then
+                        If i <> 6 Then
                             P(k, i, 0) = 1
                         End If
                         k += 1
@@ -880,7 +880,7 @@ Module LevelsGame
                     k = 8
                     While k < 12
                         ' Row 1 is skipped, so columns 8..11 get 1 in rows 0, 2, 3 and 4 only.
-                        If Not (i = 1) Then P(k, i, 0) = 1
+                        If i <> 1 Then P(k, i, 0) = 1
                         k += 1
                     End While
                     i += 1
@@ -1688,7 +1688,7 @@ Module LevelsGame
                     While k < 12
                         ' Row 6 is skipped here as well, so columns 8..11 get 1 in every row
                         ' except row 6.
-                        If Not (i = 6) Then
+                        If i <> 6 Then
                             P(k, i, 0) = 1
                         End If
                         k += 1
